@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="default.aspx.vb" Inherits="admin_passwordresetportal_systemsettings_default" ViewStateEncryptionMode="Always" %>
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="default.aspx.vb" Inherits="admin_passwordresetportal_systemsettings_default" ViewStateEncryptionMode="Always" %>
 
 <!DOCTYPE html>
 
@@ -36,12 +36,32 @@
             var firstUploadFileName = files[0].name;
 
             document.getElementById("HiddenTitleLogoFileName").value = firstUploadFileName;
-            document.getElementById("TitleLogoChanged").value = "true";
+            document.getElementById("TitleLogoChanged").value = "True";
         }
 
         function OnFileUploadRemoved1(sender, args) {
             // clear the value in the hidden field in case they selected an image then change their mind
             document.getElementById("HiddenTitleLogoFileName").value = "";
+        }
+
+        // The page that the user came from, kept across this page's own postbacks.
+        if (document.referrer.split("?")[0] != location.href.split("?")[0]) {
+            sessionStorage.setItem("SystemSettingsReturnUrl", document.referrer);
+        }
+
+        function SystemSettingsSaved(redirect) {
+            alert("The System Settings have been saved.");
+            if (redirect == "True") {
+                location.href = sessionStorage.getItem("SystemSettingsReturnUrl") || "/";
+            }
+        }
+
+        function openMobilePreview() {
+            window.open("/preview.aspx", "MobilePreview", "width=390,height=760");
+        }
+
+        function openDesktopPreview() {
+            window.open("/preview.aspx", "DesktopPreview", "width=1280,height=800");
         }
     </script>
     <telerik:RadCodeBlock runat="server" ID="RadCodeBlock1">

@@ -278,6 +278,15 @@ Public Class admin_passwordresetportal_systemsettings_default
     End Function
 
 
+    Protected Sub RadAjaxManager1_AjaxRequest(sender As Object, e As AjaxRequestEventArgs) Handles RadAjaxManager1.AjaxRequest
+        ' "Restore Default Logo" clears the stored logo and shows the default one.
+        If e.Argument = "RestoreLogo" Then
+            PasswordResetPortal.SystemSetting.UpdateCustomLogo(Nothing, Nothing)
+            PasswordstateLogo.Attributes("src") = "/images/logos/portal_logo.png"
+        End If
+    End Sub
+
+
     Protected Sub ADSyncInterval_SelectedIndexChanged(sender As Object, e As RadComboBoxSelectedIndexChangedEventArgs) Handles ADSyncInterval.SelectedIndexChanged
         ' SelectedValue is a string compared numerically here. "0" means a fixed daily time, and
         ' any other value is a recurring interval.
