@@ -56,12 +56,18 @@
             }
         }
 
+        // The preview links open their window on the click, as a popup blocker allows; the script
+        // that their postback registers then shows the preview in it.
+        function openPreview(name, url) {
+            window.open(url || "", name, name == "MobilePreview" ? "width=390,height=760" : "width=1280,height=800");
+        }
+
         function openMobilePreview() {
-            window.open("/preview.aspx", "MobilePreview", "width=390,height=760");
+            openPreview("MobilePreview", "/preview.aspx");
         }
 
         function openDesktopPreview() {
-            window.open("/preview.aspx", "DesktopPreview", "width=1280,height=800");
+            openPreview("DesktopPreview", "/preview.aspx");
         }
     </script>
     <telerik:RadCodeBlock runat="server" ID="RadCodeBlock1">
@@ -300,9 +306,9 @@
                                 </Items>
                              </telerik:RadComboBox>
                              &nbsp;&nbsp;
-                             <asp:LinkButton ID="PreviewMobileButton" runat="server" CssClass="stLink2" CausesValidation="false">Preview Mobile</asp:LinkButton>&nbsp;<asp:LinkButton 
+                             <asp:LinkButton ID="PreviewMobileButton" runat="server" CssClass="stLink2" CausesValidation="false" OnClientClick="openPreview('MobilePreview');">Preview Mobile</asp:LinkButton>&nbsp;<asp:LinkButton 
                                  ID="PreviewDesktopButton" runat="server" 
-                                 CssClass="stLink2" CausesValidation="false">Preview Desktop</asp:LinkButton>
+                                 CssClass="stLink2" CausesValidation="false" OnClientClick="openPreview('DesktopPreview');">Preview Desktop</asp:LinkButton>
                           <br />
                         </div>
 

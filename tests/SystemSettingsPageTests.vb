@@ -22,6 +22,7 @@ Public Class SystemSettingsPageTests
         Dim options As New ChromeOptions With {.BinaryLocation = "/usr/bin/chromium"}
         options.AddArguments("--headless", "--no-sandbox", "--disable-gpu", "--disable-quic", "--no-first-run",
                              "--disable-background-networking", "--disable-component-update", "--disable-sync")
+        options.AddExcludedArgument("disable-popup-blocking")
         Browser = New ChromeDriver(ChromeDriverService.CreateDefaultService("/usr/bin", "chromedriver"), options)
         Browser.Manage().Timeouts().ImplicitWait = TimeSpan.FromSeconds(5)
         Wait = New WebDriverWait(Browser, TimeSpan.FromSeconds(60))
@@ -76,6 +77,12 @@ Public Class SystemSettingsPageTests
         Return text
     End Function
 
+    ' Clicks the save link and checks that the page tells of the save.
+    Private Sub Save(link As String)
+        Element(link).Click()
+        Assert.Equal(Saved, AcceptAlert())
+    End Sub
+
     ' Runs action, then waits for the page that its postback brings.
     Private Sub PostBack(action As Action)
         Dim page As IWebElement = Browser.FindElement(By.TagName("html"))
@@ -126,8 +133,7 @@ Public Class SystemSettingsPageTests
         Tab("Syslog Server")
         Type("SyslogServer", "syslog.example.org")
         Element("SyslogUDP_1").Click()
-        Element("SaveButton").Click()
-        Assert.Equal(Saved, AcceptAlert())
+        Save("SaveButton")
 
         Open()
         Assert.Equal({"14", "04", "30", "<p>Ask for a subscription.</p>", "https://reset.example.org", "9", "60", "45", "syslog.example.org"},
@@ -141,8 +147,7 @@ Public Class SystemSettingsPageTests
         Browser.ExecuteScript("location.href = '/default.aspx';")
         Tab("Miscellaneous")
         Type("BruteForceAttempts", "12")
-        Element("SaveCloseButton").Click()
-        Assert.Equal(Saved, AcceptAlert())
+        Save("SaveCloseButton")
         Wait.Until(Function(driver) driver.Url.EndsWith("/error/nonsecurityadmin.aspx"))
 
         Open()
@@ -208,39 +213,26 @@ Public Class SystemSettingsPageTests
             Browser.FindElements(By.CssSelector("#RadTabStrip1 a"))(i).Click()
             Assert.Equal(views(i), views.Single(Function(view) Element(view).Displayed))
         Next
-        Element("SaveButton").Click()
-        Assert.Equal(Saved, AcceptAlert())
+        Save("SaveButton")
         Assert.Equal("ProxyServerPage", views.Single(Function(view) Element(view).Displayed))
     End Sub
 
     <Fact>
-    Public Sub AnUploadedLogoIsStoredAndShown()
-        Dim logo As String = Path.Combine(Path.GetTempPath(), "uploaded-logo.png")
-        File.WriteAllBytes(logo, File.ReadAllBytes(Path.Combine(Root, "src/images/logos/portal_logo.png")))
-        Open()
-        Tab("Branding")
-        Browser.FindElement(By.CssSelector("#AsyncUpload1 input")).SendKeys(logo)
-        Element("SaveButton").Click()
-        Assert.Equal(Saved, AcceptAlert())
-        Assert.EndsWith("/images/logos/uploaded-logo.png", LogoSource())
-
-        Open()
-        Assert.EndsWith("/images/logos/uploaded-logo.png", LogoSource())
-    End Sub
-
-    <Fact>
-    Public Sub AnUploadOfAnotherTypeIsRefused()
+    Public Sub AnUploadedLogoIsStoredAndShownAndAnotherTypeIsRefused()
         Dim text As String = Path.Combine(Path.GetTempPath(), "refused-logo.txt")
+        Dim logo As String = Path.Combine(Path.GetTempPath(), "uploaded-logo.png")
         File.WriteAllText(text, "not an image")
+        File.Copy(Path.Combine(Root, "src/images/logos/portal_logo.png"), logo, True)
         Open()
         Tab("Branding")
         Browser.FindElement(By.CssSelector("#AsyncUpload1 input")).SendKeys(text)
         Assert.StartsWith("Upload failed", AcceptAlert())
-        Element("SaveButton").Click()
-        Assert.Equal(Saved, AcceptAlert())
+        Browser.FindElement(By.CssSelector("#AsyncUpload1 input")).SendKeys(logo)
+        Save("SaveButton")
+        Assert.EndsWith("/images/logos/uploaded-logo.png", LogoSource())
 
         Open()
-        Assert.EndsWith("/images/logos/portal_logo.png", LogoSource())
+        Assert.EndsWith("/images/logos/uploaded-logo.png", LogoSource())
         Assert.False(File.Exists(Path.Combine(Root, "src/images/logos/refused-logo.txt")))
     End Sub
 
@@ -262,8 +254,7 @@ Public Class SystemSettingsPageTests
         Open()
         Tab("Branding")
         Element("RadImageGallery1_1").Click()
-        Element("SaveButton").Click()
-        Assert.Equal(Saved, AcceptAlert())
+        Save("SaveButton")
 
         Open()
         Assert.Contains("BackgroundImage=green.png", Browser.PageSource)
