@@ -38,7 +38,6 @@ Public Class RadComboBox
         MyBase.AddAttributesToRender(writer)
         writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID)
         If AutoPostBack Then writer.AddAttribute(HtmlTextWriterAttribute.Onchange, Page.ClientScript.GetPostBackEventReference(Me, ""))
-        If Not Enabled Then writer.AddAttribute(HtmlTextWriterAttribute.Disabled, "disabled")
     End Sub
 
     Protected Overrides Sub RenderContents(writer As HtmlTextWriter)
