@@ -105,14 +105,11 @@ Public Class admin_passwordresetportal_systemsettings_default
 
 
     Public Sub PopulateFields()
-        Dim dr As DataRow
-        Dim dt As New DataTable
-
-        dt = PasswordResetPortal.SystemSetting.QuerySystemSettings()
+        Dim dt As DataTable = PasswordResetPortal.SystemSetting.QuerySystemSettings()
 
         ' Only one settings row is expected. With several rows the last row wins, and with none
         ' the controls keep their markup defaults.
-        For Each dr In dt.Rows
+        For Each dr As DataRow In dt.Rows
 
             Dim sanitizer As New Ganss.XSS.HtmlSanitizer
 
@@ -203,9 +200,7 @@ Public Class admin_passwordresetportal_systemsettings_default
         ' If the gallery index does not parse, glistvalue stays empty and an empty background file
         ' name is saved.
         If Int32.TryParse(BrandingImageIndex.Text, rowIndex) Then
-            Dim item As ImageGalleryItem
-            item = TryCast(RadImageGallery1.Items(rowIndex), ImageGalleryItem)
-            glistvalue = item.ImageUrl
+            glistvalue = RadImageGallery1.Items(rowIndex).ImageUrl
         End If
         ' Only the last path segment is kept. For example, an ImageUrl of
         ' "/images/backgrounds/sky.jpg" gives "sky.jpg", and an empty value gives "".
@@ -237,7 +232,6 @@ Public Class admin_passwordresetportal_systemsettings_default
                 If path.StartsWith(logoFolder, StringComparison.OrdinalIgnoreCase) AndAlso System.IO.File.Exists(path) Then
                     Dim byteData() As Byte = System.IO.File.ReadAllBytes(path)
                     PasswordResetPortal.SystemSetting.UpdateCustomLogo(HiddenTitleLogoFileName.Text, byteData)
-                    byteData = Nothing
                 End If
             End If
 
@@ -260,14 +254,10 @@ Public Class admin_passwordresetportal_systemsettings_default
         ' already run by then.
         PasswordResetPortal.SystemSetting.UpdateSystemSettings(EnrollmentError.Content, SubscriptionError.Content, VerificationPolicyError.Content, CInt(BruteForceAttempts.Text), filename, AD_HourRadComboBox.SelectedValue & ":" & AD_MinuteRadComboBox.SelectedValue, CInt(ADSyncInterval.SelectedValue), ADNoSecurityGroups.SelectedValue, EnrollmentEmailDays.SelectedValue, PasswordResetPortalURL.Text, EventLogMonitor.SelectedValue, SyslogServer.Text, SyslogServerPort.Text, CSSFile.SelectedValue, emailDaysArray, EmailReminderHour.SelectedValue & ":" & EmailReminderMinute.SelectedValue, PasswordResetReminder.Content, ExpiringPasswordEmailSubject.Text, ShowDomainList.SelectedValue, UseRegExMatchingBadPasswords.SelectedValue, SyslogUDP.SelectedValue)
 
-        Dim sb As String
         ' Redirect is concatenated as "True" or "False" and passed to the client function as a
-        ' string.
-        sb = "SystemSettingsSaved('" & Redirect & "');"
-
-        ' Every handler registers under the same type and key "RunJavascript", so one request
-        ' registers only one of these scripts.
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "RunJavascript", sb.ToString(), True)
+        ' string. Every handler registers under the same type and key "RunJavascript", so one
+        ' request registers only one of these scripts.
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "RunJavascript", "SystemSettingsSaved('" & Redirect & "');", True)
     End Sub
 
 
@@ -311,9 +301,7 @@ Public Class admin_passwordresetportal_systemsettings_default
         glistvalue = ""
 
         If Int32.TryParse(BrandingImageIndex.Text, rowIndex) Then
-            Dim item As ImageGalleryItem
-            item = TryCast(RadImageGallery1.Items(rowIndex), ImageGalleryItem)
-            glistvalue = item.ImageUrl
+            glistvalue = RadImageGallery1.Items(rowIndex).ImageUrl
         End If
 
         Dim array() As String = glistvalue.Split("/")
@@ -329,10 +317,7 @@ Public Class admin_passwordresetportal_systemsettings_default
         Session("CSSFile") = cssFileName
         Session("ImageName") = filename
 
-        Dim sb As String
-        sb = "openMobilePreview();"
-
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "RunJavascript", sb.ToString(), True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "RunJavascript", "openMobilePreview();", True)
 
     End Sub
 
@@ -346,9 +331,7 @@ Public Class admin_passwordresetportal_systemsettings_default
         glistvalue = ""
 
         If Int32.TryParse(BrandingImageIndex.Text, rowIndex) Then
-            Dim item As ImageGalleryItem
-            item = TryCast(RadImageGallery1.Items(rowIndex), ImageGalleryItem)
-            glistvalue = item.ImageUrl
+            glistvalue = RadImageGallery1.Items(rowIndex).ImageUrl
         End If
 
         Dim array() As String = glistvalue.Split("/")
@@ -362,10 +345,7 @@ Public Class admin_passwordresetportal_systemsettings_default
         Session("CSSFile") = cssFileName
         Session("ImageName") = filename
 
-        Dim sb As String
-        sb = "openDesktopPreview();"
-
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "RunJavascript", sb.ToString(), True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "RunJavascript", "openDesktopPreview();", True)
 
     End Sub
 
