@@ -121,9 +121,9 @@ Public Class admin_passwordresetportal_systemsettings_default
             If dr("ADSyncInterval") = 0 Then
                 ' The schedule is stored as "HH:MM" and only applies when the interval is 0. For
                 ' example, "02:30" selects hour "02" and minute "30".
-                Dim array() As String = dr("ADSyncSchedule").Split(New Char() {":"c})
-                AD_HourRadComboBox.SelectedValue = array(0)
-                AD_MinuteRadComboBox.SelectedValue = array(1)
+                Dim adSyncSchedule() As String = dr("ADSyncSchedule").Split(New Char() {":"c})
+                AD_HourRadComboBox.SelectedValue = adSyncSchedule(0)
+                AD_MinuteRadComboBox.SelectedValue = adSyncSchedule(1)
             Else
                 AD_HourRadComboBox.Enabled = False
                 AD_MinuteRadComboBox.Enabled = False
@@ -154,16 +154,16 @@ Public Class admin_passwordresetportal_systemsettings_default
 
             ' Expects exactly five colon-separated "True"/"False" values in CheckBoxList item
             ' order. Fewer values throw IndexOutOfRangeException.
-            Dim array2() As String = dr("SendReminderEmailDays").Split(New Char() {":"c})
-            SendReminderEmailDays.Items(0).Selected = array2(0)
-            SendReminderEmailDays.Items(1).Selected = array2(1)
-            SendReminderEmailDays.Items(2).Selected = array2(2)
-            SendReminderEmailDays.Items(3).Selected = array2(3)
-            SendReminderEmailDays.Items(4).Selected = array2(4)
+            Dim reminderDays() As String = dr("SendReminderEmailDays").Split(New Char() {":"c})
+            SendReminderEmailDays.Items(0).Selected = reminderDays(0)
+            SendReminderEmailDays.Items(1).Selected = reminderDays(1)
+            SendReminderEmailDays.Items(2).Selected = reminderDays(2)
+            SendReminderEmailDays.Items(3).Selected = reminderDays(3)
+            SendReminderEmailDays.Items(4).Selected = reminderDays(4)
 
-            Dim array3() As String = dr("EmailReminderSchedule").Split(New Char() {":"c})
-            EmailReminderHour.SelectedValue = array3(0)
-            EmailReminderMinute.SelectedValue = array3(1)
+            Dim reminderSchedule() As String = dr("EmailReminderSchedule").Split(New Char() {":"c})
+            EmailReminderHour.SelectedValue = reminderSchedule(0)
+            EmailReminderMinute.SelectedValue = reminderSchedule(1)
 
             ' Stored HTML goes through HtmlSanitizer before it is loaded into the editors.
             PasswordResetReminder.Content = sanitizer.Sanitize(dr("PasswordResetReminder").ToString())
@@ -192,24 +192,24 @@ Public Class admin_passwordresetportal_systemsettings_default
 
 
     Sub SaveSystemSettings(ByVal Redirect As Boolean)
-        Dim filename, glistvalue As String
+        Dim filename, imageUrl As String
         Dim rowIndex As Integer = 0
         filename = ""
-        glistvalue = ""
+        imageUrl = ""
 
-        ' If the gallery index does not parse, glistvalue stays empty and an empty background file
+        ' If the gallery index does not parse, imageUrl stays empty and an empty background file
         ' name is saved.
         If Int32.TryParse(BrandingImageIndex.Text, rowIndex) Then
-            glistvalue = RadImageGallery1.Items(rowIndex).ImageUrl
+            imageUrl = RadImageGallery1.Items(rowIndex).ImageUrl
         End If
         ' Only the last path segment is kept. For example, an ImageUrl of
         ' "/images/backgrounds/sky.jpg" gives "sky.jpg", and an empty value gives "".
-        Dim array() As String = glistvalue.Split("/")
-        Dim size As Integer = array.Count
+        Dim urlSegments() As String = imageUrl.Split("/")
+        Dim size As Integer = urlSegments.Count
         If size = 1 Then
-            filename = array(0)
+            filename = urlSegments(0)
         Else
-            filename = array(size - 1)
+            filename = urlSegments(size - 1)
         End If
 
         ' The logo is only written when the client flags a change. The flag is reset afterwards so
@@ -244,15 +244,14 @@ Public Class admin_passwordresetportal_systemsettings_default
             TitleLogoChanged.Text = "False"
         End If
 
-        Dim emailDaysArray As String = ""
         ' A Boolean joined with & becomes "True" or "False", for example
         ' "True:False:False:True:False". PopulateFields reads it back by position, so the item
         ' order must match.
-        emailDaysArray = SendReminderEmailDays.Items(0).Selected & ":" & SendReminderEmailDays.Items(1).Selected & ":" & SendReminderEmailDays.Items(2).Selected & ":" & SendReminderEmailDays.Items(3).Selected & ":" & SendReminderEmailDays.Items(4).Selected
+        Dim emailDays As String = SendReminderEmailDays.Items(0).Selected & ":" & SendReminderEmailDays.Items(1).Selected & ":" & SendReminderEmailDays.Items(2).Selected & ":" & SendReminderEmailDays.Items(3).Selected & ":" & SendReminderEmailDays.Items(4).Selected
 
         ' CInt throws on empty or non-numeric BruteForceAttempts text. Any logo update above has
         ' already run by then.
-        PasswordResetPortal.SystemSetting.UpdateSystemSettings(EnrollmentError.Content, SubscriptionError.Content, VerificationPolicyError.Content, CInt(BruteForceAttempts.Text), filename, AD_HourRadComboBox.SelectedValue & ":" & AD_MinuteRadComboBox.SelectedValue, CInt(ADSyncInterval.SelectedValue), ADNoSecurityGroups.SelectedValue, EnrollmentEmailDays.SelectedValue, PasswordResetPortalURL.Text, EventLogMonitor.SelectedValue, SyslogServer.Text, SyslogServerPort.Text, CSSFile.SelectedValue, emailDaysArray, EmailReminderHour.SelectedValue & ":" & EmailReminderMinute.SelectedValue, PasswordResetReminder.Content, ExpiringPasswordEmailSubject.Text, ShowDomainList.SelectedValue, UseRegExMatchingBadPasswords.SelectedValue, SyslogUDP.SelectedValue)
+        PasswordResetPortal.SystemSetting.UpdateSystemSettings(EnrollmentError.Content, SubscriptionError.Content, VerificationPolicyError.Content, CInt(BruteForceAttempts.Text), filename, AD_HourRadComboBox.SelectedValue & ":" & AD_MinuteRadComboBox.SelectedValue, CInt(ADSyncInterval.SelectedValue), ADNoSecurityGroups.SelectedValue, EnrollmentEmailDays.SelectedValue, PasswordResetPortalURL.Text, EventLogMonitor.SelectedValue, SyslogServer.Text, SyslogServerPort.Text, CSSFile.SelectedValue, emailDays, EmailReminderHour.SelectedValue & ":" & EmailReminderMinute.SelectedValue, PasswordResetReminder.Content, ExpiringPasswordEmailSubject.Text, ShowDomainList.SelectedValue, UseRegExMatchingBadPasswords.SelectedValue, SyslogUDP.SelectedValue)
 
         ' Redirect is concatenated as "True" or "False" and passed to the client function as a
         ' string. Every handler registers under the same type and key "RunJavascript", so one
@@ -294,22 +293,22 @@ Public Class admin_passwordresetportal_systemsettings_default
 
     Private Sub PreviewMobileButton_Click(sender As Object, e As EventArgs) Handles PreviewMobileButton.Click
 
-        Dim cssFileName, filename, glistvalue As String
+        Dim cssFileName, filename, imageUrl As String
         Dim rowIndex As Integer = 0
         cssFileName = CSSFile.SelectedValue
         filename = ""
-        glistvalue = ""
+        imageUrl = ""
 
         If Int32.TryParse(BrandingImageIndex.Text, rowIndex) Then
-            glistvalue = RadImageGallery1.Items(rowIndex).ImageUrl
+            imageUrl = RadImageGallery1.Items(rowIndex).ImageUrl
         End If
 
-        Dim array() As String = glistvalue.Split("/")
-        Dim size As Integer = array.Count
+        Dim urlSegments() As String = imageUrl.Split("/")
+        Dim size As Integer = urlSegments.Count
         If size = 1 Then
-            filename = array(0)
+            filename = urlSegments(0)
         Else
-            filename = array(size - 1)
+            filename = urlSegments(size - 1)
         End If
 
         ' The preview pages opened by the script read the chosen stylesheet and background image
@@ -324,22 +323,22 @@ Public Class admin_passwordresetportal_systemsettings_default
 
     Private Sub PreviewDesktopButton_Click(sender As Object, e As EventArgs) Handles PreviewDesktopButton.Click
 
-        Dim cssFileName, filename, glistvalue As String
+        Dim cssFileName, filename, imageUrl As String
         Dim rowIndex As Integer = 0
         cssFileName = CSSFile.SelectedValue
         filename = ""
-        glistvalue = ""
+        imageUrl = ""
 
         If Int32.TryParse(BrandingImageIndex.Text, rowIndex) Then
-            glistvalue = RadImageGallery1.Items(rowIndex).ImageUrl
+            imageUrl = RadImageGallery1.Items(rowIndex).ImageUrl
         End If
 
-        Dim array() As String = glistvalue.Split("/")
-        Dim size As Integer = array.Count
+        Dim urlSegments() As String = imageUrl.Split("/")
+        Dim size As Integer = urlSegments.Count
         If size = 1 Then
-            filename = array(0)
+            filename = urlSegments(0)
         Else
-            filename = array(size - 1)
+            filename = urlSegments(size - 1)
         End If
 
         Session("CSSFile") = cssFileName
