@@ -74,7 +74,6 @@
         <script type="text/javascript">
             function imageNavigate(sender, args) {
             document.cookie = 'BackgroundImage=<%= Session("BackgroundImage") %>';
-            var imageGallery = $find('<%= RadImageGallery1.ClientID %>');
 
                 var index = sender.get_currentImageIndex()
                 document.getElementById("<%= BrandingImageIndex.ClientID %>").value = index;
